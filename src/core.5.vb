@@ -488,7 +488,7 @@ Partial Public Class core
                 Try
                     ' The client side passes Nothing as the sender; OnRead_ser passes the
                     ' handleClinet that sent the frame.
-                    Scenario.ReadOS(arr(i), Nothing)
+                    Scenario.a(arr(i), Nothing)
                 Catch ex As Exception
                     CLIENT_msg("Входящее сообщение неподдерживается протоколом: " & arr(i))
                 End Try
@@ -557,7 +557,7 @@ Partial Public Class core
         For i = 0 To (arr.Length - 1)
             If arr(i) <> "" Then
                 Try
-                    Scenario.ReadOS(arr(i), client)
+                    Scenario.a(arr(i), client)
                 Catch ex As Exception
                     SERVER_msg("Сервер не может выполнить команду: " & arr(i))
                 End Try

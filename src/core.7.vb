@@ -7,11 +7,6 @@ Imports System.Net.Sockets
 Partial Public Class core
     Inherits System.Windows.Forms.Form
 
-    Public isGame As Object
-    Public isFreeAnswer As Object
-    Public connected_game_name As Object
-    Public connected_game_info As Object
-
     Private Sub ToolStripButton20_Click(sender As System.Object, e As System.EventArgs) Handles ToolStripButton20.Click
         If ListView2.SelectedItems.Count > 0 Then
             ' The score in column 2 grows by the value in column 6. For example, 10 + 5 gives 15.

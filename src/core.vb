@@ -21,20 +21,11 @@ Partial Public Class core
 
 
 
-    Public connected_project_name
-
     ''' <summary>
     ''' Unlike the untyped lastanswered above, this one is typed String, so assigning a number to it
     ''' converts the number to text.
     ''' </summary>
     Public lastanswered_ID As String
-
-    Public stavka_maker 'тот, кто делает ставку
-    Public gamedir As String
-
-    Public answer2 As String
-
-    Public answer3 As String
 
 
     ''' <summary>
