@@ -312,6 +312,12 @@ Partial Public Class core
         NotifyIcon1.ShowBalloonTip(1000)
         ToolStripComboBox5.SelectedIndex = 0
         ToolStripComboBox6.SelectedIndex = 0
+        For Each c In {"N", "id", "Название", "Описание", "Статус"} : games.Columns.Add(c) : Next
+        For Each c In {"id", "Название", "Описание", "Не минусовать"} : rounds.Columns.Add(c) : Next
+        ' A topic holds at most five tasks.
+        For Each c In {"Тема", "1", "2", "3", "4", "5"} : game_topics.Columns.Add(c) : Next
+        ' The main host's address may be set for this run, e.g. to a local stand-in.
+        If Environ("INTELLECT_MAINHOST") <> "" Then mainhost = Environ("INTELLECT_MAINHOST")
 
         _CLIENT = New Class_client
         ' Detaching the tabs hides them until a parent is assigned again.

@@ -55,14 +55,14 @@ Partial Public Class core
                 <role>server</role>
                 <type>consolemessageforclient</type>
                 <content>
-                    <message>Сервер сообщает всем: " & ToolStripButton6.Text & "</message>
+                    <message>Сервер сообщает всем: " & ToolStripTextBox1.Text & "</message>
                 </content>
              </root>"
         ' The `~` suffix is added here, as in the other direct sends, and the box is cleared after
         ' sending.
         _SERVER.Send_all(message & "`~`")
 
-        ToolStripButton6.Text = ""
+        ToolStripTextBox1.Text = ""
 
     End Sub
 
