@@ -1,5 +1,8 @@
 Imports System.Threading
 
+' Every copy of the program owns UI threads and ports: the tests run one at a time.
+<Assembly: CollectionBehavior(DisableTestParallelization:=True)>
+
 ''' <summary>
 ''' One copy of the program as a user starts it: the start screen, a role picked, core open. Each
 ''' copy runs on a UI thread of its own, so the forms' default instances are its own.
