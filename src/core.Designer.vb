@@ -285,7 +285,7 @@ Partial Class core
         Me.ListView1.Columns.AddRange(New System.Windows.Forms.ColumnHeader() {Me.ColumnHeader1, Me.ColumnHeader2, Me.ColumnHeader3, Me.ColumnHeader4, Me.ColumnHeader5, Me.ColumnHeader6})
         resources.ApplyResources(Me.ListView1, "ListView1")
         Me.ListView1.FullRowSelect = True
-        Me.ListView1.Groups.AddRange(New System.Windows.Forms.ListViewGroup() {CType(resources.GetObject("ListView1.Groups"), System.Windows.Forms.ListViewGroup), CType(resources.GetObject("ListView1.Groups1"), System.Windows.Forms.ListViewGroup), CType(resources.GetObject("ListView1.Groups2"), System.Windows.Forms.ListViewGroup), CType(resources.GetObject("ListView1.Groups3"), System.Windows.Forms.ListViewGroup), CType(resources.GetObject("ListView1.Groups4"), System.Windows.Forms.ListViewGroup)})
+        Me.ListView1.Groups.AddRange(New System.Windows.Forms.ListViewGroup() {New System.Windows.Forms.ListViewGroup(resources.GetString("ListView1.Groups")), New System.Windows.Forms.ListViewGroup(resources.GetString("ListView1.Groups1")), New System.Windows.Forms.ListViewGroup(resources.GetString("ListView1.Groups2")), New System.Windows.Forms.ListViewGroup(resources.GetString("ListView1.Groups3")), New System.Windows.Forms.ListViewGroup(resources.GetString("ListView1.Groups4"))})
         Me.ListView1.HideSelection = False
         Me.ListView1.MultiSelect = False
         Me.ListView1.Name = "ListView1"
@@ -714,7 +714,7 @@ Partial Class core
         resources.ApplyResources(Me.ListView2, "ListView2")
         Me.ListView2.FullRowSelect = True
         Me.ListView2.GridLines = True
-        Me.ListView2.Groups.AddRange(New System.Windows.Forms.ListViewGroup() {CType(resources.GetObject("ListView2.Groups"), System.Windows.Forms.ListViewGroup), CType(resources.GetObject("ListView2.Groups1"), System.Windows.Forms.ListViewGroup), CType(resources.GetObject("ListView2.Groups2"), System.Windows.Forms.ListViewGroup)})
+        Me.ListView2.Groups.AddRange(New System.Windows.Forms.ListViewGroup() {New System.Windows.Forms.ListViewGroup(resources.GetString("ListView2.Groups")), New System.Windows.Forms.ListViewGroup(resources.GetString("ListView2.Groups1")), New System.Windows.Forms.ListViewGroup(resources.GetString("ListView2.Groups2"))})
         Me.ListView2.HideSelection = False
         Me.ListView2.MultiSelect = False
         Me.ListView2.Name = "ListView2"
