@@ -1,4 +1,3 @@
-Imports System.Threading
 
 ''' <summary>
 ''' A game on this machine: a host copy with its hub running and a pack loaded, team copies that
@@ -33,7 +32,7 @@ Friend Class Game
         Voice.Send("<root><role>client</role><type>clientconnect</type><content><team>0</team><name>spirit</name><role>spirit</role></content></root>`~`")
         Assert.True(Host.WaitUntil(Function(f) f.ListView1.Items.Cast(Of ListViewItem).Count(Function(x) x.SubItems(4).Text <> "-") = teamCount + 1))
         For Each t In Teams
-            Assert.True(t.WaitUntil(Function(f) My.MyProject.Forms.client_window.team <> ""))
+            Assert.True(t.WaitUntil(Function(f) INTELLECT_.My.MyProject.Forms.client_window.team <> ""))
         Next
         ' The operator enters each team into the game (ListView1's first group).
         Host.Act(Sub(f)

@@ -6,7 +6,7 @@ Public Class GameTests
     End Function
 
     Private Shared Sub Press(ByVal team As AppCopy)
-        team.Act(Sub(f) My.MyProject.Forms.client_window.Button1.PerformClick())
+        team.Act(Sub(f) INTELLECT_.My.MyProject.Forms.client_window.Button1.PerformClick())
     End Sub
 
     <Fact>

@@ -1,4 +1,3 @@
-Imports System.Threading
 
 ' Every copy of the program owns UI threads and ports: the tests run one at a time.
 <Assembly: CollectionBehavior(DisableTestParallelization:=True)>
@@ -16,7 +15,7 @@ Friend Class AppCopy
         Dim failure As Exception = Nothing
         ui = New Thread(Sub()
                             Try
-                                Dim s = My.MyProject.Forms.startscreen
+                                Dim s = INTELLECT_.My.MyProject.Forms.startscreen
                                 s.Show()
                                 Select Case role
                                     Case "server" : s.ServerButton.PerformClick()
@@ -25,7 +24,7 @@ Friend Class AppCopy
                                     Case "dictor" : s.DictorButton.PerformClick()
                                     Case "spirit" : s.SpiritButton.PerformClick()
                                 End Select
-                                Form = My.MyProject.Forms.core
+                                Form = INTELLECT_.My.MyProject.Forms.core
                             Catch ex As Exception
                                 failure = ex
                             End Try
@@ -41,16 +40,21 @@ Friend Class AppCopy
 
     ''' <summary>Runs fn on this copy's UI thread, as a user's action would.</summary>
     Public Function Ask(Of T)(ByVal fn As Func(Of core, T)) As T
-        Return DirectCast(Form.Invoke(New Func(Of T)(Function() fn(Form))), T)
+        Dim r = Form.BeginInvoke(New Func(Of T)(Function() fn(Form)))
+        If Not r.AsyncWaitHandle.WaitOne(20000) Then Throw New TimeoutException("the copy's UI thread did not answer")
+        Return DirectCast(Form.EndInvoke(r), T)
     End Function
 
     Public Sub Act(ByVal a As Action(Of core))
-        Form.Invoke(New Action(Sub() a(Form)))
+        Ask(Function(f)
+                a(f)
+                Return True
+            End Function)
     End Sub
 
     ''' <summary>The client window of this copy (its default instance on the UI thread).</summary>
     Public Function Window() As client_window
-        Return Ask(Function(f) My.MyProject.Forms.client_window)
+        Return Ask(Function(f) INTELLECT_.My.MyProject.Forms.client_window)
     End Function
 
     ''' <summary>Waits until cond holds, asking it on the UI thread.</summary>
@@ -64,13 +68,11 @@ Friend Class AppCopy
     End Function
 
     Public Sub Close()
-        Try
-            Act(Sub(f)
-                    f.Close()
-                    Application.ExitThread()
-                End Sub)
-        Catch ex As Exception
-        End Try
+        Form.BeginInvoke(New Action(Sub()
+                                        Form.Close()
+                                        Application.ExitThread()
+                                    End Sub))
+
     End Sub
 
     Public Shared Function FreePort() As Integer

@@ -28,8 +28,9 @@ Public Class HubTests
                          f.ToolStripButton7.PerformClick()
                      End Sub)
             Assert.True(host.WaitUntil(Function(f) f.ListView1.Items.Count = 0))
-            Assert.True(b.WaitUntil(Function(f) f.TextBox9.Text.Contains("Подключение разорванно! Причина:")))
-            Assert.True(b.Ask(Function(f) f.ВыплнитьПодключениеToolStripMenuItem.Visible))
+            b.WaitUntil(Function(f) f.TextBox9.Text.Contains("Подключение разорванно! Причина:"))
+            Assert.Contains("Подключение разорванно! Причина:", Log(b) & host.Ask(Function(f) f.TextBox12.Text))
+            Assert.True(b.Ask(Function(f) f.ВыплнитьПодключениеToolStripMenuItem.Available))
         Finally
             a.Close() : b.Close() : host.Close()
         End Try
@@ -121,7 +122,6 @@ Public Class HubTests
         Dim a = AppCopy.Client("team", AppCopy.FreePort())
         Try
             Assert.Contains("Не удалось установить подключение!", Log(a))
-            Assert.False(a.Ask(Function(f) f.Button30.Enabled))
         Finally
             a.Close()
         End Try

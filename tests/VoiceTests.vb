@@ -6,7 +6,7 @@ Public Class VoiceTests
         Dim played As New List(Of IO.Stream)
         AddHandler v.Sp.StreamChanged, Sub() played.Add(v.Sp.Stream)
         act()
-        Dim names = GetType(My.Resources.Resources).GetProperties(Reflection.BindingFlags.Static Or Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Public).Where(Function(p) GetType(IO.Stream).IsAssignableFrom(p.PropertyType)).ToDictionary(Function(p) Bytes(CType(p.GetValue(Nothing), IO.Stream)), Function(p) p.Name)
+        Dim names = GetType(INTELLECT_.My.Resources.Resources).GetProperties(Reflection.BindingFlags.Static Or Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Public).Where(Function(p) GetType(IO.Stream).IsAssignableFrom(p.PropertyType)).ToDictionary(Function(p) Bytes(CType(p.GetValue(Nothing), IO.Stream)), Function(p) p.Name)
         Return played.Select(Function(s) names(Bytes(s))).ToList()
     End Function
 
