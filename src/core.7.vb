@@ -115,8 +115,8 @@ Partial Public Class core
         ' games holds.
         DataGridView1.DataSource = games
 
-        ' Assigning a plain Object clears the rounds grid until a game row is entered.
-        DataGridView2.DataSource = New Object
+        ' Assigning Nothing clears the rounds grid until a game row is entered.
+        DataGridView2.DataSource = Nothing
     End Sub
 
     Private Sub ВыплнитьПодключениеToolStripMenuItem_Click(sender As System.Object, e As System.EventArgs) Handles ВыплнитьПодключениеToolStripMenuItem.Click
@@ -536,7 +536,7 @@ Partial Public Class core
                         ' Old rounds and the round selector are cleared before the new ones load,
                         ' so a parse error leaves them empty.
                         rounds.Rows.Clear()
-                        DataGridView2.DataSource = New Object
+                        DataGridView2.DataSource = Nothing
                         activeround.Items.Clear()
                         If isMyGames And isAuth Then
                             If isGame Then

@@ -190,7 +190,7 @@ Partial Public Class core
 
             Try
                 rounds.Rows.Clear()
-                DataGridView2.DataSource = New Object
+                DataGridView2.DataSource = Nothing
 
 
                 activeround.Items.Clear()
