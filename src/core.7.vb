@@ -330,6 +330,7 @@ Partial Public Class core
 
     Private Sub ПрмиенитьToolStripMenuItem_Click(sender As System.Object, e As System.EventArgs) Handles ПрмиенитьToolStripMenuItem.Click
         Spiritsdelay = Convert.ToInt32(ToolStripTextBox5.Text)
+        Spirit.voice_delay = Spiritsdelay
         MsgBox(Spirit.voice_delay)
     End Sub
 

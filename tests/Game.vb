@@ -77,7 +77,7 @@ Friend Class Game
 
     Public Function WaitGot(ByVal who As Object, ByVal type As String, Optional ByVal count As Integer = 1) As List(Of XDocument)
         Dim sw = Diagnostics.Stopwatch.StartNew()
-        While Got(who, type).Count < count AndAlso sw.ElapsedMilliseconds < 8000
+        While Got(who, type).Count < count AndAlso sw.ElapsedMilliseconds < 20000
             Thread.Sleep(50)
         End While
         Return Got(who, type)

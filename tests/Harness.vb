@@ -58,13 +58,30 @@ Friend Class AppCopy
     End Function
 
     ''' <summary>Waits until cond holds, asking it on the UI thread.</summary>
-    Public Function WaitUntil(ByVal cond As Func(Of core, Boolean), Optional ByVal ms As Integer = 8000) As Boolean
+    Public Function WaitUntil(ByVal cond As Func(Of core, Boolean), Optional ByVal ms As Integer = 20000) As Boolean
         Dim sw = Diagnostics.Stopwatch.StartNew()
         Do
             If Ask(cond) Then Return True
             If sw.ElapsedMilliseconds > ms Then Return False
             Thread.Sleep(50)
         Loop
+    End Function
+
+    ''' <summary>Runs a click that shows a message box, closes the box and returns its text.</summary>
+    Public Function ClickThroughBox(ByVal a As Action(Of core)) As String
+        Form.BeginInvoke(New Action(Sub() a(Form)))
+        Dim text As String = Nothing
+        WaitUntil(Function(f)
+                      For Each o As Form In Application.OpenForms
+                          If o.GetType().Name = "MessageBoxForm" Then
+                              text = CStr(o.GetType().GetField("msgbox_text", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).GetValue(o))
+                              o.Close()
+                              Return True
+                          End If
+                      Next
+                      Return False
+                  End Function)
+        Return text
     End Function
 
     Public Sub Close()

@@ -26,4 +26,16 @@ Public Class VoiceTests
         Dim v As New voice
         Assert.Equal(expected, String.Join(" ", Clips(v, Sub() v.say_digit(n))))
     End Sub
+
+    <Fact>
+    Public Sub TheDelayBetweenPhrasesIsAppliedAndShown()
+        Dim host As New AppCopy("spirit")
+        Try
+            host.Act(Sub(f) f.ToolStripTextBox5.Text = "250")
+            Assert.Equal("250", host.ClickThroughBox(Sub(f) f.ПрмиенитьToolStripMenuItem.PerformClick()))
+            Assert.Equal(250, host.Ask(Function(f) f.Spiritsdelay))
+        Finally
+            host.Close()
+        End Try
+    End Sub
 End Class
