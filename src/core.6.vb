@@ -79,7 +79,7 @@ Partial Public Class core
     Private Sub ToolStripButton14_Click(sender As Object, e As EventArgs) Handles ToolStripButton14.Click
 
         Try
-            If ListView1.SelectedItems.Count > 0 Then
+            If ListView2.SelectedItems.Count > 0 Then
                 ' The group is changed first because RemoveByKey takes away the ListView2 item
                 ' whose key is used to find the ListView1 item. Errors are ignored, so a failed
                 ' step leaves both lists as they are.

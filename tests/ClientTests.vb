@@ -84,8 +84,8 @@ Public Class ClientTests
         Try
             g.Choose(0, 1)
             g.Host.Act(Sub(f) f.q_open_button.PerformClick())
-            g.Teams(0).Act(Sub(f) INTELLECT_.My.MyProject.Forms.client_window.Button1.PerformClick())
-            Assert.True(g.Teams(1).WaitUntil(Function(f) f.NotifyIcon1.BalloonTipText = "Отвечает команда #1 Команда 1"))
+            g.Teams(1).Act(Sub(f) INTELLECT_.My.MyProject.Forms.client_window.Button1.PerformClick())
+            Assert.True(g.Teams(0).WaitUntil(Function(f) f.NotifyIcon1.BalloonTipText = "Отвечает команда #2 Команда 2"))
         Finally
             g.Close()
         End Try

@@ -34,6 +34,11 @@ Friend Class Game
         For Each t In Teams
             Assert.True(t.WaitUntil(Function(f) INTELLECT_.My.MyProject.Forms.client_window.team <> ""))
         Next
+        ' Mono keeps one balloon window a process: team copies sharing this one would hang each
+        ' other in ShowBalloonTip on a notice to all, so only team 1's copy keeps its tray icon.
+        For Each t In Teams.Skip(1)
+            t.Act(Sub(f) f.NotifyIcon1 = Nothing)
+        Next
         ' The operator enters each team into the game (ListView1's first group).
         Host.Act(Sub(f)
                      For Each it As ListViewItem In f.ListView1.Items
