@@ -1,10 +1,6 @@
 ''' <summary>The client copies: team terminal, scoreboard and presenter pages, voice station, notices (jobs 24 to 27).</summary>
 Public Class ClientTests
 
-    Private Shared Function Window(ByVal c As AppCopy) As client_window
-        Return c.Ask(Function(f) INTELLECT_.My.MyProject.Forms.client_window)
-    End Function
-
     <Fact>
     Public Sub RegisteringATeamOpensItsWindowWithItsNumberAndName()
         Dim g As New Game(1, False)

@@ -13,7 +13,6 @@ Public Class HubTests
         Dim b = AppCopy.Client("team", port)
         Try
             Assert.True(host.WaitUntil(Function(f) f.ListView1.Items.Count = 2))
-            Dim first = host.Ask(Function(f) f.ListView1.Items(0))
             Assert.Equal("127.0.0.1", host.Ask(Function(f) f.ListView1.Items(0).SubItems(2).Text))
             Assert.Equal(4, host.Ask(Function(f) f.ListView1.Groups.IndexOf(f.ListView1.Items(0).Group)))
             Assert.NotEqual(host.Ask(Function(f) f.ListView1.Items(0).SubItems(1).Text), host.Ask(Function(f) f.ListView1.Items(1).SubItems(1).Text))
