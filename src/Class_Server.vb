@@ -198,16 +198,8 @@ Public Class Class_Server
             Do
                 Dim n As Integer = stream.Read(buf, 0, buf.Length)
                 If n <= 0 Then Exit Do
-                Dim from As Integer = Math.Max(0, pending.Length - 2)
-                pending.Append(chars, 0, decoder.GetChars(buf, 0, n, chars, 0))
-                ' Only complete frames are passed on; the tail waits for its "`~`".
-                Dim idx As Integer = pending.ToString(from, pending.Length - from).LastIndexOf("`~`")
-                If idx >= 0 Then
-                    Dim cut As Integer = from + idx + 3
-                    Dim frames As String = pending.ToString(0, cut)
-                    pending.Remove(0, cut)
-                    RaiseEvent OnRead(c, frames)
-                End If
+                Dim frames As String = TakeFrames(pending, decoder, buf, n, chars)
+                If frames <> "" Then RaiseEvent OnRead(c, frames)
             Loop
         Catch ex As Exception
         End Try
@@ -221,6 +213,21 @@ Public Class Class_Server
         Kick(c, "Клиент закрыл подключение")
         RaiseEvent Disconnect(c, c.reason)
     End Sub
+
+    ''' <summary>
+    ''' Decodes n bytes read into pending and takes off the complete frames, up to the last "`~`"
+    ''' ("" when none has ended yet); the tail waits for its "`~`". The client link reads the same way.
+    ''' </summary>
+    Friend Shared Function TakeFrames(ByVal pending As System.Text.StringBuilder, ByVal decoder As System.Text.Decoder, ByVal buf As Byte(), ByVal n As Integer, ByVal chars As Char()) As String
+        Dim from As Integer = Math.Max(0, pending.Length - 2)
+        pending.Append(chars, 0, decoder.GetChars(buf, 0, n, chars, 0))
+        Dim idx As Integer = pending.ToString(from, pending.Length - from).LastIndexOf("`~`")
+        If idx < 0 Then Return ""
+        Dim cut As Integer = from + idx + 3
+        Dim frames As String = pending.ToString(0, cut)
+        pending.Remove(0, cut)
+        Return frames
+    End Function
 
     ''' <summary>
     ''' One connected client and its game state.

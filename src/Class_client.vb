@@ -92,16 +92,8 @@ Public Class Class_client
         Try
             Do
                 If n > 0 Then
-                    Dim from As Integer = Math.Max(0, pending.Length - 2)
-                    pending.Append(chars, 0, decoder.GetChars(buf, 0, n, chars, 0))
-                    ' Only complete frames are passed on; the tail waits for its "`~`".
-                    Dim idx As Integer = pending.ToString(from, pending.Length - from).LastIndexOf("`~`")
-                    If idx >= 0 Then
-                        Dim cut As Integer = from + idx + 3
-                        Dim frames As String = pending.ToString(0, cut)
-                        pending.Remove(0, cut)
-                        RaiseEvent OnRead(frames)
-                    End If
+                    Dim frames As String = Class_Server.TakeFrames(pending, decoder, buf, n, chars)
+                    If frames <> "" Then RaiseEvent OnRead(frames)
                 End If
                 n = stream.Read(buf, 0, buf.Length)
             Loop While n > 0

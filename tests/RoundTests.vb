@@ -20,6 +20,14 @@ Public Class RoundTests
         If accept Then g.Host.Act(Sub(f) f.Accept_team_answer_button.PerformClick())
     End Sub
 
+    ' Team 1 answers right twice in a row, so its bonus panel opens, and is answering a third question.
+    Private Shared Sub WithBonus(g As Game)
+        Answer(g, 1, True)
+        Answer(g, 1, True)
+        Answer(g, 1)
+        Assert.True(g.Teams(0).WaitUntil(Function(f) Win.Panel5.Visible))
+    End Sub
+
     ' The operator selects team n's row in ListView2 and types its bank.
     Private Shared Sub Bank(g As Game, n As Integer, value As String)
         g.Host.Act(Sub(f)
@@ -128,10 +136,7 @@ Public Class RoundTests
     Public Sub ThePigHandsTheQuestionOnAndTheHostCanTakeEveryBonusAway()
         Dim g = New Game()
         Try
-            Answer(g, 1, True)
-            Answer(g, 1, True)
-            Answer(g, 1)
-            Assert.True(g.Teams(0).WaitUntil(Function(f) Win.Panel5.Visible))
+            WithBonus(g)
             g.Teams(0).Act(Sub(f) Win.Button7.PerformClick())
             Assert.Equal({"1"}, Said(g, "say_get_bonus_pig"))
             Assert.True(g.Teams(0).WaitUntil(Function(f) Win.Panel3.Visible And Not Win.Panel5.Visible And Win.ComboBox1.Text = "2 - Команда 2"))
@@ -149,10 +154,7 @@ Public Class RoundTests
     Public Sub ImmunityKeepsTheScoreOnceWhenADeclineChargesTheCost()
         Dim g = New Game(1)
         Try
-            Answer(g, 1, True)
-            Answer(g, 1, True)
-            Answer(g, 1)
-            Assert.True(g.Teams(0).WaitUntil(Function(f) Win.Panel5.Visible))
+            WithBonus(g)
             g.Teams(0).Act(Sub(f) Win.Button5.PerformClick())
             Assert.Equal({"1"}, Said(g, "say_get_imun"))
             Assert.True(g.Teams(0).WaitUntil(Function(f) Not Win.Panel5.Visible))
@@ -172,10 +174,7 @@ Public Class RoundTests
     Public Sub DoubleDoublesTheCostOfTheQuestion()
         Dim g = New Game(1)
         Try
-            Answer(g, 1, True)
-            Answer(g, 1, True)
-            Answer(g, 1)
-            Assert.True(g.Teams(0).WaitUntil(Function(f) Win.Panel5.Visible))
+            WithBonus(g)
             g.Teams(0).Act(Sub(f) Win.Button6.PerformClick())
             Assert.Equal({"1"}, Said(g, "say_get_bonus_double"))
             Assert.Equal("20", g.Row(1)(5))
