@@ -55,7 +55,7 @@ Partial Public Class core
                 <role>server</role>
                 <type>consolemessageforclient</type>
                 <content>
-                    <message>Сервер сообщает всем: " & ToolStripTextBox1.Text & "</message>
+                    <message>Сервер сообщает всем: " & System.Security.SecurityElement.Escape(ToolStripTextBox1.Text) & "</message>
                 </content>
              </root>"
         ' The `~` suffix is added here, as in the other direct sends, and the box is cleared after
@@ -200,7 +200,7 @@ Partial Public Class core
     ''' Changes the team mode only while a game runs. "not_q" is used here, while opening a question
     ''' uses "q".
     ''' </summary>
-    Private Sub ToolStripComboBox6_Click(sender As Object, e As EventArgs) Handles ToolStripComboBox6.Click
+    Private Sub ToolStripComboBox6_Click(sender As Object, e As EventArgs) Handles ToolStripComboBox6.SelectedIndexChanged
         If isgamestarted Then
             If ToolStripComboBox6.SelectedIndex = 0 Then
                 change_team_mode(0, "not_q")

@@ -84,6 +84,15 @@ Friend Class AppCopy
         Return text
     End Function
 
+    ''' <summary>A mouse click on a tool strip item, the way a user's reaches it: Mono's PerformClick
+    ''' clicks a disabled item too, its mouse handling doesn't.</summary>
+    Public Shared Sub MouseClick(ByVal item As ToolStripItem)
+        Dim e As New MouseEventArgs(MouseButtons.Left, 1, item.Bounds.X + item.Bounds.Width \ 2, item.Bounds.Y + item.Bounds.Height \ 2, 0)
+        For Each n In {"OnMouseMove", "OnMouseDown", "OnMouseUp"}
+            GetType(ToolStrip).GetMethod(n, Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(item.Owner, {e})
+        Next
+    End Sub
+
     Public Sub Close()
         Form.BeginInvoke(New Action(Sub()
                                         Form.Close()
@@ -100,9 +109,9 @@ Friend Class AppCopy
         Return p
     End Function
 
-    ''' <summary>A host copy with its hub started from the Сервер menu.</summary>
-    Public Shared Function Host(ByRef port As Integer) As AppCopy
-        Dim h As New AppCopy("server")
+    ''' <summary>A host copy (h, or a new one) with its hub started from the Сервер menu.</summary>
+    Public Shared Function Host(ByRef port As Integer, Optional ByVal h As AppCopy = Nothing) As AppCopy
+        If h Is Nothing Then h = New AppCopy("server")
         Dim p = FreePort()
         port = p
         h.Act(Sub(f)

@@ -81,17 +81,21 @@ Public Class HubTests
     <Fact>
     Public Sub TheHostsMessageReachesEveryClientAndTheBoxEmpties()
         Dim port As Integer
-        Dim host = AppCopy.Host(port)
+        ' Before the hub runs the button is off: the click does nothing and the copy stays up.
+        Dim host As New AppCopy("server")
+        host.Act(Sub(f)
+                     f.ToolStripTextBox1.Text = "a<b & c"
+                     AppCopy.MouseClick(f.ToolStripButton6)
+                 End Sub)
+        Assert.Equal("a<b & c False", host.Ask(Function(f) f.ToolStripTextBox1.Text & " " & f.ToolStripButton6.Enabled))
+        AppCopy.Host(port, host)
         Dim a = AppCopy.Client("team", port)
         Dim b = AppCopy.Client("tablo", port)
         Try
             Assert.True(host.WaitUntil(Function(f) f.ListView1.Items.Count = 2))
-            host.Act(Sub(f)
-                         f.ToolStripTextBox1.Text = "Перерыв пять минут"
-                         f.ToolStripButton6.PerformClick()
-                     End Sub)
-            Assert.True(a.WaitUntil(Function(f) f.TextBox9.Text.Contains("Сервер сообщает всем: Перерыв пять минут")))
-            Assert.True(b.WaitUntil(Function(f) f.TextBox9.Text.Contains("Сервер сообщает всем: Перерыв пять минут")))
+            host.Act(Sub(f) AppCopy.MouseClick(f.ToolStripButton6))
+            Assert.True(a.WaitUntil(Function(f) f.TextBox9.Text.Contains("Сервер сообщает всем: a<b & c")))
+            Assert.True(b.WaitUntil(Function(f) f.TextBox9.Text.Contains("Сервер сообщает всем: a<b & c")))
             Assert.Equal("", host.Ask(Function(f) f.ToolStripTextBox1.Text))
         Finally
             a.Close() : b.Close() : host.Close()

@@ -246,11 +246,10 @@ Public Class RoundTests
             g.Host.Act(Sub(f) f.ToolStripButton17.PerformClick())
             Assert.Equal("55", g.Row(1)(1))
 
-            ' The mode box sends its mode when clicked.
-            g.Host.Act(Sub(f)
-                           f.ToolStripComboBox6.SelectedIndex = 0
-                           f.ToolStripComboBox6.PerformClick()
-                       End Sub)
+            ' A pick from the mode box sends that mode to the teams.
+            g.Host.Act(Sub(f) f.ToolStripComboBox6.SelectedIndex = 2)
+            Assert.True(g.Teams(0).WaitUntil(Function(f) Win.Panel2.Visible And Win.mode = 2))
+            g.Host.Act(Sub(f) f.ToolStripComboBox6.SelectedIndex = 0)
             Assert.True(g.Teams(0).WaitUntil(Function(f) Win.Button1.Visible And Not Win.Panel1.Visible And Win.mode = 0))
 
             ' The answer in a message box, closed from here.
