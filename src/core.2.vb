@@ -87,7 +87,7 @@ Partial Public Class core
     Public Function doAuth_NEW(key)
         Dim exitcode As String
         Try
-            api_auth = XDocument.Load("http://" & mainhost & "/api.php?get=auth&token=" & key.ToString)
+            api_auth = XDocument.Load("https://" & mainhost & "/api.php?get=auth&token=" & key.ToString)
             If api_auth.Element("root").Element("status") = "OK" Then
                 u_id = api_auth.Element("root").Element("user").Element("id").Value
                 u_name = api_auth.Element("root").Element("user").Element("name").Value
@@ -109,7 +109,7 @@ Partial Public Class core
     Public Function doMyGames_NEW(key)
         Dim exitcode As String
         Try
-            api_myGames = XDocument.Load("http://" & mainhost & "/api.php?get=myGames&token=" & key)
+            api_myGames = XDocument.Load("https://" & mainhost & "/api.php?get=myGames&token=" & key)
             If api_myGames.Element("root").Element("status") = "OK" Then
                 exitcode = "ok"
             Else
@@ -125,7 +125,7 @@ Partial Public Class core
         Dim exitcode As String
         If connected_game_id Then
             Try
-                api_gamestasks = XDocument.Load("http://" & mainhost & "/api.php?get=gamestasks&id=" & connected_game_id.ToString & "&token=" & key.ToString)
+                api_gamestasks = XDocument.Load("https://" & mainhost & "/api.php?get=gamestasks&id=" & connected_game_id.ToString & "&token=" & key.ToString)
                 If api_gamestasks.Element("root").Element("status") = "OK" Then
 
                     exitcode = "ok"
@@ -403,7 +403,7 @@ Partial Public Class core
                 Next
 
             Catch ex As Exception
-
+                CLIENT_msg(ex.Message)
             End Try
         End If
     End Sub

@@ -174,8 +174,8 @@ Partial Public Class core
 
         For Each team As XElement In page.Element("root").Element("teams").Elements("team")
             foot = foot & "<div class=""teamscorehandler"">
-                                                <div class=""teamscorename"">#" & team.Element("team_number").ToString & " " & team.Element("team_name").ToString & "</div>
-                                                <div class=""teamscorescore"">" & team.Element("result").ToString & "</div>
+                                                <div class=""teamscorename"">#" & System.Net.WebUtility.HtmlEncode(team.Element("team_number").Value) & " " & System.Net.WebUtility.HtmlEncode(team.Element("team_name").Value) & "</div>
+                                                <div class=""teamscorescore"">" & System.Net.WebUtility.HtmlEncode(team.Element("result").Value) & "</div>
                                             </div>"
         Next
 

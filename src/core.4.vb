@@ -154,8 +154,8 @@ Partial Public Class core
         Dim roundid As Integer = 0
 
         For Each teamresult In teamresults.Element("root").Element("teams").Elements("team")
-            tablo_questionlist = tablo_questionlist & "<tr><td class=""themetitle"">#" & teamresult.Element("team_number").ToString & " " & teamresult.Element("team_name").ToString & "</td><td class=""questionlist"">"
-            tablo_questionlist = tablo_questionlist + "<span class=""menucost "">" + teamresult.Element("result").ToString + "</span>"
+            tablo_questionlist = tablo_questionlist & "<tr><td class=""themetitle"">#" & System.Net.WebUtility.HtmlEncode(teamresult.Element("team_number").Value) & " " & System.Net.WebUtility.HtmlEncode(teamresult.Element("team_name").Value) & "</td><td class=""questionlist"">"
+            tablo_questionlist = tablo_questionlist + "<span class=""menucost "">" + System.Net.WebUtility.HtmlEncode(teamresult.Element("result").Value) + "</span>"
             tablo_questionlist = tablo_questionlist & "</td></tr>"
         Next
 
@@ -203,8 +203,8 @@ Partial Public Class core
         Dim tablo_questionlist As String = ""
 
         For Each teamsanswer In teamsanswers.Element("root").Element("teams").Elements("team")
-            tablo_questionlist = tablo_questionlist & "<tr><td class=""themetitle"">#" & teamsanswer.Element("team_number").ToString & " " & teamsanswer.Element("team_name").ToString & "</td><td class=""questionlist"">"
-            tablo_questionlist = tablo_questionlist + "<span class=""menuanswer "">Ставка: " + teamsanswer.Element("team_cost").ToString + "<br>" + teamsanswer.Element("team_answer").ToString + "</span>"
+            tablo_questionlist = tablo_questionlist & "<tr><td class=""themetitle"">#" & System.Net.WebUtility.HtmlEncode(teamsanswer.Element("team_number").Value) & " " & System.Net.WebUtility.HtmlEncode(teamsanswer.Element("team_name").Value) & "</td><td class=""questionlist"">"
+            tablo_questionlist = tablo_questionlist + "<span class=""menuanswer "">Ставка: " + System.Net.WebUtility.HtmlEncode(teamsanswer.Element("team_cost").Value) + "<br>" + System.Net.WebUtility.HtmlEncode(teamsanswer.Element("team_answer").Value) + "</span>"
             tablo_questionlist = tablo_questionlist & "</td></tr>"
         Next
         tablo_questionlist = "<div class=""roundname"">Полученные ответы</div><table class=""menutable"">" & tablo_questionlist & "</table>"
@@ -314,7 +314,7 @@ Partial Public Class core
                                 Me.ListView2.Items(Me.ListView2.Items.IndexOfKey(client_item.ID)).SubItems(6).Text = ggg
                                 Me.ListView2.Enabled = False
                             Catch ex As Exception
-
+                                CLIENT_msg(ex.Message)
                             End Try
                             Exit For
                         End If

@@ -307,7 +307,7 @@ Partial Public Class core
     Private Sub core_Load(sender As Object, e As EventArgs) Handles MyBase.Load
         startscreen.Close()
         NotifyIcon1.Visible = True
-        NotifyIcon1.BalloonTipText = "Spirit"
+        NotifyIcon1.BalloonTipTitle = "Spirit"
         NotifyIcon1.BalloonTipText = "Система Интеллект+ готова к настройке"
         NotifyIcon1.ShowBalloonTip(1000)
         ToolStripComboBox5.SelectedIndex = 0
@@ -333,7 +333,7 @@ Partial Public Class core
         For Each Host In Hosts
             If Host.AddressFamily = Net.Sockets.AddressFamily.InterNetwork Then
                 ToolStripStatusLabel4.Text += " " + Host.ToString + " "
-            Else
+            ElseIf Not Array.Exists(Hosts, Function(h) h.AddressFamily = Net.Sockets.AddressFamily.InterNetwork) Then
                 Label1.Text = "нет подключения к сети"
             End If
 
@@ -453,14 +453,15 @@ Partial Public Class core
     End Sub
     Private Sub CLIENT_msg_Invoke(ByVal t As String)
         Try
-            ' Before the handle exists, the message is dropped. Invoke is synchronous, so the
-            ' calling thread waits until the UI thread has run the handler.
+            ' Before the handle exists, the message is dropped, and so is it when Invoke fails
+            ' on another thread (the form closing). Invoke is synchronous, so the calling thread
+            ' waits until the UI thread has run the handler.
             If Me.IsHandleCreated Then
                 Dim d As New Class_client.StatusInvoker(AddressOf CLIENT_msg)
                 Me.Invoke(d, New Object() {t})
             End If
         Catch ex As Exception
-            CLIENT_msg(ex.Message)
+            If Not Me.InvokeRequired Then CLIENT_msg(ex.Message)
         End Try
     End Sub
     Private Sub CLIENT_Disconnected(ByVal reson As String)

@@ -621,7 +621,7 @@ Partial Public Class core
         For Each ip As IPAddress In System.Net.Dns.GetHostEntry(System.Net.Dns.GetHostName).AddressList()
             If ip.AddressFamily = System.Net.Sockets.AddressFamily.InterNetwork Then
                 ToolStripStatusLabel4.Text &= " " & ip.ToString & " "
-            Else
+            ElseIf Not Array.Exists(System.Net.Dns.GetHostEntry(System.Net.Dns.GetHostName).AddressList(), Function(a) a.AddressFamily = System.Net.Sockets.AddressFamily.InterNetwork) Then
                 Label1.Text = "нет подключения к сети"
             End If
         Next

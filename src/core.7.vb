@@ -10,10 +10,8 @@ Partial Public Class core
     Private Sub ToolStripButton20_Click(sender As System.Object, e As System.EventArgs) Handles ToolStripButton20.Click
         If ListView2.SelectedItems.Count > 0 Then
             ' The score in column 2 grows by the value in column 6. For example, 10 + 5 gives 15.
-            ' Column 6 starts empty for teams added from ListView1, and Convert throws on empty or
-            ' non-numeric text. This line sits outside the Try below, so that exception leaves the
-            ' handler.
-            ListView2.SelectedItems(0).SubItems(2).Text = (Convert.ToInt32(ListView2.SelectedItems(0).SubItems(2).Text) + Convert.ToInt32(ListView2.SelectedItems(0).SubItems(6).Text)).ToString
+            ' Column 6 starts empty for teams added from ListView1: Val reads that as 0.
+            ListView2.SelectedItems(0).SubItems(2).Text = (Convert.ToInt32(ListView2.SelectedItems(0).SubItems(2).Text) + Convert.ToInt32(Val(ListView2.SelectedItems(0).SubItems(6).Text))).ToString
 
             Try
 
@@ -25,8 +23,8 @@ Partial Public Class core
                         ' text. Every matching peer is updated, not just the first.
                         If mypeer.GetClientRole.ToString = "team" And mypeer.GetTeamNumber.ToString = ListView2.SelectedItems(0).SubItems(0).Text Then
                             ' Convert.ToInt16 throws above 32767 or below -32768. The Catch
-                            ' swallows it, so the list shows the new score while the peer keeps
-                            ' its old kopilka.
+                            ' writes it to the log: the list shows the new score while the peer
+                            ' keeps its old kopilka.
                             mypeer.kopilka = Convert.ToInt16(ListView2.SelectedItems(0).SubItems(2).Text)
                         End If
                     Next
@@ -34,7 +32,7 @@ Partial Public Class core
                     _SERVER.execute_queue()
                 End If
             Catch ex As Exception
-
+                CLIENT_msg(ex.Message)
             End Try
 
 
@@ -43,7 +41,7 @@ Partial Public Class core
 
     Private Sub ToolStripButton17_Click(sender As System.Object, e As System.EventArgs) Handles ToolStripButton17.Click
         If ListView2.SelectedItems.Count > 0 Then
-            ListView2.SelectedItems(0).SubItems(2).Text = (Convert.ToInt32(ListView2.SelectedItems(0).SubItems(2).Text) - Convert.ToInt32(ListView2.SelectedItems(0).SubItems(6).Text)).ToString
+            ListView2.SelectedItems(0).SubItems(2).Text = (Convert.ToInt32(ListView2.SelectedItems(0).SubItems(2).Text) - Convert.ToInt32(Val(ListView2.SelectedItems(0).SubItems(6).Text))).ToString
 
             Try
 
@@ -59,7 +57,7 @@ Partial Public Class core
                     _SERVER.execute_queue()
                 End If
             Catch ex As Exception
-
+                CLIENT_msg(ex.Message)
             End Try
         End If
     End Sub
@@ -184,11 +182,12 @@ Partial Public Class core
                 ' "0" goes to the device before the port closes and the worker is cancelled.
                 cp.port1.WriteLine("0" + vbNewLine)
                 cp.port1.Close()
+                psku_active = False
                 If BackgroundWorker1.IsBusy Then BackgroundWorker1.CancelAsync()
 
             Else
                 ToolStripStatusLabel3.Text = "ПСКУ не подключено"
-                NotifyIcon1.BalloonTipText = "ПСКУ"
+                NotifyIcon1.BalloonTipTitle = "ПСКУ"
                 NotifyIcon1.BalloonTipText = "Персональное сигнально-коммуникационное отключено."
                 NotifyIcon1.ShowBalloonTip(1000)
                 psku_active = False
@@ -250,13 +249,13 @@ Partial Public Class core
             ' The port is left open for the worker once a device answered.
             BackgroundWorker1.RunWorkerAsync()
             ToolStripStatusLabel3.Text = "ПСКУ подключено"
-            NotifyIcon1.BalloonTipText = "ПСКУ"
+            NotifyIcon1.BalloonTipTitle = "ПСКУ"
             NotifyIcon1.BalloonTipText = "Персональное сигнально-коммуникационное устройство подключено к системе."
             NotifyIcon1.ShowBalloonTip(1000)
 
         Else
             ToolStripStatusLabel3.Text = "ПСКУ не обнаружено"
-            NotifyIcon1.BalloonTipText = "ПСКУ"
+            NotifyIcon1.BalloonTipTitle = "ПСКУ"
             NotifyIcon1.BalloonTipText = "Персональное сигнально-коммуникационное устройство не обнаружено. Попробуйте установить драйвер или подключиться вручную."
             NotifyIcon1.ShowBalloonTip(5000)
         End If
@@ -278,7 +277,7 @@ Partial Public Class core
                     cp.port1.WriteLine("rand" + vbNewLine)
                     BackgroundWorker1.RunWorkerAsync()
                     ToolStripStatusLabel3.Text = "ПСКУ подключено"
-                    NotifyIcon1.BalloonTipText = "ПСКУ"
+                    NotifyIcon1.BalloonTipTitle = "ПСКУ"
                     NotifyIcon1.BalloonTipText = "Персональное сигнально-коммуникационное устройство подключено к системе."
                     NotifyIcon1.ShowBalloonTip(1000)
 

@@ -7,7 +7,7 @@ Public Class MainHostTests
         Dim dir = AppDomain.CurrentDomain.BaseDirectory
         Dim stand = Diagnostics.Process.Start(New Diagnostics.ProcessStartInfo("mono", """" & IO.Path.Combine(dir, "MainHost.exe") & """ " & port & " """ & IO.Path.Combine(dir, "data") & """") With {.UseShellExecute = False, .RedirectStandardOutput = True})
         stand.StandardOutput.ReadLine()
-        Environment.SetEnvironmentVariable("INTELLECT_MAINHOST", "127.0.0.1:" & port)
+        Environment.SetEnvironmentVariable("INTELLECT_MAINHOST", "localhost:" & port)
         Dim host As New AppCopy("server")
         Try
             Dim connect = Function(key As String) host.Ask(Function(f)

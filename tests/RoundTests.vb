@@ -230,6 +230,12 @@ Public Class RoundTests
             Assert.Single(g.WaitGot(g.Teams(0), "lights_team_falstart"))
             Assert.Equal("55 True", g.Host.Ask(Function(f) f._SERVER.User_List.Values.Cast(Of Class_Server.handleClinet).Where(Function(c) c.GetClientRole = "team").Select(Function(c) c.kopilka & " " & c.GetTeamFalstart).Single()))
             g.Host.Act(Sub(f) f.ToolStripTextBox8.Text = "0")
+            ' With no cost in column 6 yet, adding or taking it leaves the bank as it is.
+            g.Host.Act(Sub(f)
+                           f.ToolStripButton20.PerformClick()
+                           f.ToolStripButton17.PerformClick()
+                       End Sub)
+            Assert.Equal("55", g.Row(1)(1))
 
             ' Team 1 answers question 102 in free-answer mode; the operator adds and takes its cost.
             g.Choose(0, 2)
