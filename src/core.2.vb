@@ -62,7 +62,7 @@ Partial Public Class core
                 Me.Invoke(New Class_Server.StatusInvoker3(AddressOf Scenario.a), xml, cli)
             End If
         Catch ex As Exception
-            CLIENT_msg(ex.Message)
+            CLIENT_msg_Invoke(ex.Message)
         End Try
     End Sub
     Public Sub client_scenario_invoke(tst As XDocument, Optional cli As Class_Server.handleClinet = Nothing)
@@ -71,7 +71,7 @@ Partial Public Class core
                 Me.Invoke(New Class_Server.StatusInvoker5(AddressOf Scenario.client_scenario), tst, cli)
             End If
         Catch ex As Exception
-            CLIENT_msg(ex.Message)
+            CLIENT_msg_Invoke(ex.Message)
         End Try
     End Sub
     Public Sub spirit_scenario_invoke(tst As XDocument, Optional cli As Class_Server.handleClinet = Nothing)
@@ -80,7 +80,7 @@ Partial Public Class core
                 Me.Invoke(New Class_Server.StatusInvoker5(AddressOf Scenario.Spirit_scenario), tst, cli)
             End If
         Catch ex As Exception
-            CLIENT_msg(ex.Message)
+            CLIENT_msg_Invoke(ex.Message)
         End Try
     End Sub
 

@@ -481,7 +481,7 @@ Partial Public Class core
                 Me.Invoke(d, New Object() {t})
             End If
         Catch ex As Exception
-            CLIENT_msg(ex.Message)
+            CLIENT_msg_Invoke(ex.Message)
         End Try
     End Sub
     Private Sub OnRead(ByVal data As String)
@@ -522,7 +522,7 @@ Partial Public Class core
                 Me.Invoke(d, New Object() {client})
             End If
         Catch ex As Exception
-            CLIENT_msg(ex.Message)
+            CLIENT_msg_Invoke(ex.Message)
         End Try
     End Sub
     Sub SERVER_Connect(ByVal client As Class_Server.handleClinet)
@@ -548,7 +548,7 @@ Partial Public Class core
                 Me.Invoke(d, New Object() {client, reson})
             End If
         Catch ex As Exception
-            CLIENT_msg(ex.Message)
+            CLIENT_msg_Invoke(ex.Message)
         End Try
     End Sub
     Sub Disconnect_ser(ByVal client As Class_Server.handleClinet, ByVal reson As String)
