@@ -1,6 +1,6 @@
 ''' <summary>
 ''' The window of a team, scoreboard or presenter copy. It shows the pages the host sends; the
-''' host's messages (scenario.vb, Sub a) show and hide the answer button and the panels, whose
+''' host's messages (scenario.vb, Sub command_action) show and hide the answer button and the panels, whose
 ''' buttons send what the host's client_scenario reads from a team.
 ''' </summary>
 Public Class client_window

@@ -495,7 +495,7 @@ Partial Public Class core
                 Try
                     ' The client side passes Nothing as the sender; OnRead_ser passes the
                     ' handleClinet that sent the frame.
-                    Scenario.a(arr(i), Nothing)
+                    Scenario.command_action(arr(i), Nothing)
                 Catch ex As Exception
                     CLIENT_msg("Входящее сообщение неподдерживается протоколом: " & arr(i))
                 End Try
@@ -564,7 +564,7 @@ Partial Public Class core
         For i = 0 To (arr.Length - 1)
             If arr(i) <> "" Then
                 Try
-                    Scenario.a(arr(i), client)
+                    Scenario.command_action(arr(i), client)
                 Catch ex As Exception
                     SERVER_msg("Сервер не может выполнить команду: " & arr(i))
                 End Try

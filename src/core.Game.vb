@@ -59,7 +59,7 @@ Partial Public Class core
     Public Sub scenario_invoke(ByVal xml As String, Optional ByVal cli As Class_Server.handleClinet = Nothing)
         Try
             If Me.IsHandleCreated Then
-                Me.Invoke(New Class_Server.StatusInvoker3(AddressOf Scenario.a), xml, cli)
+                Me.Invoke(New Class_Server.StatusInvoker3(AddressOf Scenario.command_action), xml, cli)
             End If
         Catch ex As Exception
             CLIENT_msg_Invoke(ex.Message)

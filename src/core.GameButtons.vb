@@ -593,7 +593,7 @@ Partial Public Class core
             Else
                 Try
 
-                    Scenario.a(com, Nothing)
+                    Scenario.command_action(com, Nothing)
 
                 Catch ex As Exception
                     CLIENT_msg_Invoke(ex.Message)

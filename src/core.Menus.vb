@@ -225,9 +225,9 @@ Partial Public Class core
                             ' so the next number can be opened.
                             Dim result As String = cp.port1.ReadLine()
                             If result <> "" Then
-                                ' Scenario.a gets the reply. Only psku_active, checked next,
+                                ' Scenario.command_action gets the reply. Only psku_active, checked next,
                                 ' decides whether this port is the device.
-                                Scenario.a(result, Nothing)
+                                Scenario.command_action(result, Nothing)
                                 If psku_active Then
                                     Exit For
                                 Else

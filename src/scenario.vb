@@ -421,7 +421,7 @@ Public Class scenario
 
     End Sub
 
-    Public Sub a(xml As String, Optional cli As Class_Server.handleClinet = Nothing)
+    Public Sub command_action(xml As String, Optional cli As Class_Server.handleClinet = Nothing)
         Try
             Dim tst As XDocument = XDocument.Parse(xml)
             If tst.Element("root").Element("role").Value.ToString = "client" Then
