@@ -102,7 +102,7 @@ Partial Public Class core
     End Sub
 
 
-    Private Sub ToolStripButton3_Click_1(sender As Object, e As EventArgs) Handles Team_Activate_Button.Click
+    Private Sub Team_Activate_Button_Click(sender As Object, e As EventArgs) Handles Team_Activate_Button.Click
 
 
         Dim stavka As Integer = 0
@@ -147,7 +147,7 @@ Partial Public Class core
     End Sub
 
 
-    Private Sub ToolStripButton11_Click(sender As Object, e As EventArgs) Handles Accept_team_answer_button.Click
+    Private Sub Accept_team_answer_button_Click(sender As Object, e As EventArgs) Handles Accept_team_answer_button.Click
 
         Dim stavka As Integer = 0
         If DataGridView2.SelectedCells.Count > 0 Then
@@ -200,7 +200,7 @@ Partial Public Class core
     ''' Changes the team mode only while a game runs. "not_q" is used here, while opening a question
     ''' uses "q".
     ''' </summary>
-    Private Sub ToolStripComboBox6_Click(sender As Object, e As EventArgs) Handles ToolStripComboBox6.SelectedIndexChanged
+    Private Sub ToolStripComboBox6_SelectedIndexChanged(sender As Object, e As EventArgs) Handles ToolStripComboBox6.SelectedIndexChanged
         If isgamestarted Then
             If ToolStripComboBox6.SelectedIndex = 0 Then
                 change_team_mode(0, "not_q")
@@ -227,7 +227,7 @@ Partial Public Class core
         End If
     End Sub
 
-    Private Sub ToolStripButton12_Click(sender As Object, e As EventArgs) Handles decline_team_answer_button.Click
+    Private Sub decline_team_answer_button_Click(sender As Object, e As EventArgs) Handles decline_team_answer_button.Click
         Dim i As DictionaryEntry
         Dim hs As Hashtable = _SERVER.User_List
 
@@ -393,7 +393,7 @@ Partial Public Class core
     End Sub
 
 
-    Private Sub ToolStripButton12_Click_1(sender As Object, e As EventArgs) Handles ToolStripButton12.Click
+    Private Sub ToolStripButton12_Click(sender As Object, e As EventArgs) Handles ToolStripButton12.Click
         If _SERVER.isStarted Then
             Dim spiritmes As String = "<root>
                                         <role>spirit</role>
@@ -406,7 +406,7 @@ Partial Public Class core
         End If
     End Sub
 
-    Private Sub ToolStripButton11_Click_1(sender As Object, e As EventArgs) Handles end_round_button.Click
+    Private Sub end_round_button_Click(sender As Object, e As EventArgs) Handles end_round_button.Click
         If _SERVER.isStarted Then
             Dim spiritmes As String = "<root>
                                         <role>spirit</role>
@@ -421,7 +421,7 @@ Partial Public Class core
         XML2render("top", 0)
     End Sub
 
-    Private Sub ToolStripButton3_Click_2(sender As Object, e As EventArgs) Handles ToolStripButton3.Click
+    Private Sub ToolStripButton3_Click(sender As Object, e As EventArgs) Handles ToolStripButton3.Click
 
 
         ToolStripButton3.Enabled = False

@@ -287,7 +287,7 @@ Partial Public Class core
     ''' The voice cue is queued before the answer is rendered, and the text passed to the render is
     ''' taken from Label4.
     ''' </summary>
-    Private Sub ToolStripButton9_Click(sender As System.Object, e As System.EventArgs) Handles ansbutton.Click
+    Private Sub ansbutton_Click(sender As System.Object, e As System.EventArgs) Handles ansbutton.Click
         'рендерим правильный ответ на дистанции на весь экран
         'делаем рендер с этой страницей
 
