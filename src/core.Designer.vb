@@ -166,7 +166,7 @@ Partial Class core
         Me.РазорватьСоединениеToolStripMenuItem = New System.Windows.Forms.ToolStripMenuItem()
         Me.ПСКУToolStripMenuItem = New System.Windows.Forms.ToolStripMenuItem()
         Me.ПодключениеПСКУToolStripMenuItem = New System.Windows.Forms.ToolStripMenuItem()
-        Me.АаToolStripMenuItem = New System.Windows.Forms.ToolStripMenuItem()
+        Me.НайтиАвтоматическиToolStripMenuItem = New System.Windows.Forms.ToolStripMenuItem()
         Me.ToolStripSeparator1 = New System.Windows.Forms.ToolStripSeparator()
         Me.ИспользоватьCOMToolStripMenuItem = New System.Windows.Forms.ToolStripMenuItem()
         Me.ToolStripTextBox2 = New System.Windows.Forms.ToolStripTextBox()
@@ -1189,14 +1189,14 @@ Partial Class core
         '
         'ПодключениеПСКУToolStripMenuItem
         '
-        Me.ПодключениеПСКУToolStripMenuItem.DropDownItems.AddRange(New System.Windows.Forms.ToolStripItem() {Me.АаToolStripMenuItem, Me.ToolStripSeparator1, Me.ИспользоватьCOMToolStripMenuItem, Me.ToolStripTextBox2, Me.ПодключитьToolStripMenuItem})
+        Me.ПодключениеПСКУToolStripMenuItem.DropDownItems.AddRange(New System.Windows.Forms.ToolStripItem() {Me.НайтиАвтоматическиToolStripMenuItem, Me.ToolStripSeparator1, Me.ИспользоватьCOMToolStripMenuItem, Me.ToolStripTextBox2, Me.ПодключитьToolStripMenuItem})
         Me.ПодключениеПСКУToolStripMenuItem.Name = "ПодключениеПСКУToolStripMenuItem"
         resources.ApplyResources(Me.ПодключениеПСКУToolStripMenuItem, "ПодключениеПСКУToolStripMenuItem")
         '
-        'АаToolStripMenuItem
+        'НайтиАвтоматическиToolStripMenuItem
         '
-        resources.ApplyResources(Me.АаToolStripMenuItem, "АаToolStripMenuItem")
-        Me.АаToolStripMenuItem.Name = "АаToolStripMenuItem"
+        resources.ApplyResources(Me.НайтиАвтоматическиToolStripMenuItem, "НайтиАвтоматическиToolStripMenuItem")
+        Me.НайтиАвтоматическиToolStripMenuItem.Name = "НайтиАвтоматическиToolStripMenuItem"
         '
         'ToolStripSeparator1
         '
@@ -1598,7 +1598,7 @@ Partial Class core
     Friend WithEvents ПСКУToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
     Friend WithEvents ОтключитьПСКУToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
     Friend WithEvents ПодключениеПСКУToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
-    Friend WithEvents АаToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents НайтиАвтоматическиToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
     Friend WithEvents ToolStripSeparator1 As System.Windows.Forms.ToolStripSeparator
     Friend WithEvents ИспользоватьCOMToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
     Friend WithEvents ToolStripTextBox2 As System.Windows.Forms.ToolStripTextBox

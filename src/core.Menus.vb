@@ -204,7 +204,7 @@ Partial Public Class core
     ''' Probes COM1 to COM25 on the UI thread. Each port that opens gets "psku_finder" and up to
     ''' 3000 ms to answer, so a full scan can block for about 75 seconds.
     ''' </summary>
-    Private Sub АаToolStripMenuItem_Click(sender As System.Object, e As System.EventArgs) Handles АаToolStripMenuItem.Click
+    Private Sub НайтиАвтоматическиToolStripMenuItem_Click(sender As System.Object, e As System.EventArgs) Handles НайтиАвтоматическиToolStripMenuItem.Click
         If cp.port1.IsOpen Then cp.port1.Close()
         For i = 1 To 25
             Try

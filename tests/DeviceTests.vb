@@ -5,7 +5,7 @@ Public Class DeviceTests
     Public Sub WithNoDeviceTheMenuItemsEndInTheirMessages()
         Dim host As New AppCopy("server")
         Try
-            host.Act(Sub(f) f.АаToolStripMenuItem.PerformClick())
+            host.Act(Sub(f) f.НайтиАвтоматическиToolStripMenuItem.PerformClick())
             Assert.Equal("ПСКУ не обнаружено", host.Ask(Function(f) f.ToolStripStatusLabel3.Text))
             Assert.False(host.Ask(Function(f) f.psku_active))
 
