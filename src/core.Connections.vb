@@ -14,15 +14,15 @@ Partial Public Class core
     ''' <returns>Возвращает текст вопроса в виде html разметки для вставки в webview</returns>
     Public Function createQUESTIONpage_new(rid As Integer, qid As Integer, Optional q_index As Integer = 0)
         ' Declared without As, so the HTML string comes back typed as Object.
-        Dim temp As Integer = 0
-        Dim timer As Integer = 0
+        Dim round_id As Integer = 0
+        Dim round_number As Integer = 0
         ' rid is 1-based: rid 1 selects the first <round> in document order, and that round's <id>
-        ' is used from here on. An rid of 0 or past the last round leaves temp at 0, so the error
+        ' is used from here on. An rid of 0 or past the last round leaves round_id at 0, so the error
         ' text is returned. A round whose id is 0 can never be reached.
         For Each round In api_gamestasks.Element("root").Element("rounds").Elements("round")
-            timer = timer + 1
-            If rid = timer Then
-                temp = round.Element("id").Value
+            round_number = round_number + 1
+            If rid = round_number Then
+                round_id = round.Element("id").Value
                 Exit For
             End If
         Next
@@ -40,9 +40,9 @@ Partial Public Class core
         Dim t_cost = ""
         Dim t_type = ""
 
-        If temp <> 0 Then
+        If round_id <> 0 Then
             For Each round In api_gamestasks.Element("root").Element("rounds").Elements("round")
-                If round.Element("id").Value = temp Then
+                If round.Element("id").Value = round_id Then
                     For Each topic In round.Element("topics").Elements("topic")
                         ' Overwritten for every topic visited. Only the topic containing the match
                         ' keeps its name, because the loops exit right after the match.
@@ -160,12 +160,12 @@ Partial Public Class core
     Public Function create_right_answer_page_new(rid As Integer, qid As Integer, Optional q_index As Integer = 0)
         ' Same round and task lookup as createQUESTIONpage_new, with the same rules for rid, ids
         ' and missing elements. Keep both in step.
-        Dim temp As Integer = 0
-        Dim timer As Integer = 0
+        Dim round_id As Integer = 0
+        Dim round_number As Integer = 0
         For Each round In api_gamestasks.Element("root").Element("rounds").Elements("round")
-            timer = timer + 1
-            If rid = timer Then
-                temp = round.Element("id").Value
+            round_number = round_number + 1
+            If rid = round_number Then
+                round_id = round.Element("id").Value
                 Exit For
             End If
         Next
@@ -183,9 +183,9 @@ Partial Public Class core
         Dim t_cost = ""
         Dim t_type = ""
 
-        If temp <> 0 Then
+        If round_id <> 0 Then
             For Each round In api_gamestasks.Element("root").Element("rounds").Elements("round")
-                If round.Element("id").Value = temp Then
+                If round.Element("id").Value = round_id Then
                     For Each topic In round.Element("topics").Elements("topic")
                         t_name = topic.Element("name").Value.ToString
                         For Each task In topic.Element("tasks").Elements("task")
@@ -357,7 +357,7 @@ Partial Public Class core
     End Sub
 
     Private Sub activeround_SelectedIndexChanged(sender As Object, e As EventArgs) Handles activeround.SelectedIndexChanged
-        Dim temp As Integer = 0
+        Dim round_id As Integer = 0
 
         ' Cleared first so rows from the previous round never remain, even when the list is empty.
         game_topics.Clear()
@@ -365,24 +365,24 @@ Partial Public Class core
 
             ' Starts at -1 because SelectedIndex is 0-based, unlike rid in the page builders. List
             ' entry 0 maps to the first round, which those functions call rid 1.
-            Dim timer = -1
+            Dim round_index = -1
             For Each round In api_gamestasks.Element("root").Element("rounds").Elements("round")
-                timer = timer + 1
-                If activeround.SelectedIndex = timer Then
-                    temp = round.Element("id").Value
+                round_index = round_index + 1
+                If activeround.SelectedIndex = round_index Then
+                    round_id = round.Element("id").Value
                     Exit For
                 End If
             Next
-            If temp <> 0 Then
+            If round_id <> 0 Then
                 For Each round In api_gamestasks.Element("root").Element("rounds").Elements("round")
-                    If round.Element("id").Value = temp Then
+                    If round.Element("id").Value = round_id Then
 
                         For Each topic In round.Element("topics").Elements("topic")
                             Dim newRow As DataRow = game_topics.NewRow() 'добавляем строку в таблицу с темами каждый раз когда входим в раунд
                             newRow("Тема") = topic.Element("name").Value.ToString
                             game_topics.Rows.Add(newRow)
 
-                            Dim timer2 = 0
+                            Dim task_column = 0
                             ' Costs fill columns 1 onward in task order, with column 0 holding the
                             ' topic. game_topics needs a column for each task of the longest
                             ' topic, or the indexer throws.
@@ -390,11 +390,11 @@ Partial Public Class core
                                 ' A cost of -1 is stored as the text "-1" in the same column
                                 ' position, so later tasks keep their columns.
                                 If task.Element("cost").Value.ToString = "-1" Then 'если стоимость вопроса установлена в -1, то тогда в таблице выбора рисуем пустоту, чтобы, вопрос не тревожил.
-                                    timer2 = timer2 + 1
-                                    game_topics.Rows(game_topics.Rows.Count - 1)(timer2) = "-1"
+                                    task_column = task_column + 1
+                                    game_topics.Rows(game_topics.Rows.Count - 1)(task_column) = "-1"
                                 Else
-                                    timer2 = timer2 + 1
-                                    game_topics.Rows(game_topics.Rows.Count - 1)(timer2) = task.Element("cost").Value.ToString
+                                    task_column = task_column + 1
+                                    game_topics.Rows(game_topics.Rows.Count - 1)(task_column) = task.Element("cost").Value.ToString
                                 End If
 
                             Next

@@ -306,12 +306,11 @@ Partial Public Class core
                                     "                                    </root>"
                                 Me._SERVER.Send_to_user_queue(client_item, xmlstr)
                                 Me.Scenario.send_notify_queue("all", ("На БЛИЦ отвечает команда #" & client_item.GetTeamNumber & " " & client_item.GetTeamName).ToString)
-                                Dim ggg
-                                ggg = 0
+                                Dim cost As Integer = 0
                                 If Me.DataGridView2.SelectedCells.Count > 0 Then
-                                    ggg = Convert.ToInt16(Me.DataGridView2.SelectedCells(0).Value)
+                                    cost = Convert.ToInt16(Me.DataGridView2.SelectedCells(0).Value)
                                 End If
-                                Me.ListView2.Items(Me.ListView2.Items.IndexOfKey(client_item.ID)).SubItems(6).Text = ggg
+                                Me.ListView2.Items(Me.ListView2.Items.IndexOfKey(client_item.ID)).SubItems(6).Text = cost
                                 Me.ListView2.Enabled = False
                             Catch ex As Exception
                                 CLIENT_msg(ex.Message)
@@ -331,7 +330,7 @@ Partial Public Class core
                 Me.stavka_maker = -1
                 team_answering_activity = 0
                 For Each mmember As DictionaryEntry In Me._SERVER.User_List
-                    Dim client_item As Object = CType(mmember.Value, Class_Server.handleClinet)
+                    Dim client_item As Class_Server.handleClinet = mmember.Value
                     If client_item.GetClientRole.ToString = "team" Then
                         client_item.stavka = 0
                     End If
