@@ -236,9 +236,8 @@ Partial Public Class core
         For Each item As Object In ListView2.Groups(1).Items
 
             Try
-                For Each deh In hs
+                For Each i In hs
                     Dim tmp_c As Class_Server.handleClinet
-                    i = deh
                     tmp_c = CType(i.Value, Class_Server.handleClinet)
                     If tmp_c.GetClientRole.ToString = "team" And (item.SubItems(0).Text = tmp_c.GetTeamNumber.ToString) Then
                         Dim m As String = ""
@@ -551,13 +550,10 @@ Partial Public Class core
     End Sub
 
     Private Sub BackgroundWorker1_DoWork(sender As Object, e As DoWorkEventArgs) Handles BackgroundWorker1.DoWork
-        Dim dowork As Boolean
-        dowork = True
-
         ' Each run reads one line from the signalling device. ReadLine blocks until a newline
         ' arrives. A failed read, such as a timeout, is retried while the port stays open. The
         ' first line read ends the loop. If the port closes first, e.Result is left unset.
-        While (dowork And cp.port1.IsOpen)
+        While cp.port1.IsOpen
             Try
                 Dim DataLine As String = cp.port1.ReadLine()
                 e.Result = DataLine
@@ -643,23 +639,23 @@ Partial Public Class core
             stavka_maker = lastanswered
         End If
         Try
-            Dim tmp As Object
+            Dim tmp As Class_Server.handleClinet
             Dim tmp_c As Class_Server.handleClinet = Nothing
-            Dim summa As Object = False
+            Dim bidder_found As Boolean = False
             Dim i As DictionaryEntry
 
             Dim hs As Hashtable = _SERVER.User_List
-            ' Exit For keeps tmp_c on the bidder's client and summa True. Without a match, tmp_c
-            ' ends on whatever client came last, so summa alone must guard its use.
+            ' Exit For keeps tmp_c on the bidder's client and bidder_found True. Without a match, tmp_c
+            ' ends on whatever client came last, so bidder_found alone must guard its use.
             For Each i In hs
                 tmp_c = CType(i.Value, Class_Server.handleClinet)
                 If tmp_c.GetClientRole.ToString = "team" Then
                     If tmp_c.GetTeamNumber = stavka_maker Then
-                        summa = True
+                        bidder_found = True
                         Exit For
                     Else
 
-                        summa = False
+                        bidder_found = False
                     End If
                 End If
 
@@ -691,7 +687,7 @@ Partial Public Class core
             Next
 
 
-            If summa And ListView2.Items.IndexOfKey(tmp_c.ID) > -1 Then
+            If bidder_found And ListView2.Items.IndexOfKey(tmp_c.ID) > -1 Then
                 deactivate_all_teams()
 
 
@@ -744,8 +740,7 @@ Partial Public Class core
         Dim tmp_c As Class_Server.handleClinet = Nothing
         Dim i As DictionaryEntry
         Dim hs As Hashtable = _SERVER.User_List
-        For Each deh In hs
-            i = deh
+        For Each i In hs
             tmp_c = CType(i.Value, Class_Server.handleClinet)
             If tmp_c.GetClientRole.ToString = "team" Then
                 ' Every team's bonus counter is zeroed and its panel closed.

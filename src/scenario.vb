@@ -47,14 +47,14 @@ Public Class scenario
                                         </content>
                                     </root>"
                 core._SERVER.Send_to_user_queue(cli, TEXT)
-                Dim CAT As String = "<root>
+                Dim spiritmes As String = "<root>
                                         <role>spirit</role>
                                         <type>say_team</type>
                                         <content>
                                             <team>" + cli.GetTeamNumber.ToString + "</team>
                                         </content>
                                     </root>"
-                core._SERVER.Send_to_all_spirits_queue(CAT)
+                core._SERVER.Send_to_all_spirits_queue(spiritmes)
             Catch ex As Exception
                 core.CLIENT_msg(ex.Message)
             End Try
@@ -76,14 +76,14 @@ Public Class scenario
                                     </root>"
                             core._SERVER.Send_to_user_queue(cli, TEXT)
 
-                            Dim CAT As String = "<root>
+                            Dim spiritmes As String = "<root>
                                         <role>spirit</role>
                                         <type>say_answering_team</type>
                                         <content>
                                             <team>" + cli.GetTeamNumber.ToString + "</team>
                                         </content>
                                     </root>"
-                            core._SERVER.Send_to_all_spirits_queue(CAT)
+                            core._SERVER.Send_to_all_spirits_queue(spiritmes)
 
                             Me.send_notify_queue("all", ("Отвечает команда #" & cli.GetTeamNumber & " " + cli.GetTeamName).ToString)
 
@@ -108,38 +108,36 @@ Public Class scenario
                             cli.SetTeamFalstart(True)
                             core._SERVER.Send_to_user_queue(cli, TEXT)
                             Me.send_notify_queue("all", ("Команда #" & cli.GetTeamNumber & " " + cli.GetTeamName + " оштрафована на 1 вопрос за фальстарт!").ToString)
-                            Dim CAT As String = "<root>
+                            Dim spiritmes As String = "<root>
                                         <role>spirit</role>
                                         <type>say_team_banned</type>
                                         <content>
                                             <team>" + cli.GetTeamNumber.ToString + "</team>
                                         </content>
                                     </root>"
-                            core._SERVER.Send_to_all_spirits_queue(CAT)
+                            core._SERVER.Send_to_all_spirits_queue(spiritmes)
                         End If
                     End If
                 End If
             End If
         ElseIf tst.Element("root").Element("type").Value.ToString = "cat_ready" Then
             Try
-                Dim clx As Boolean = False
-                Dim cDE As DictionaryEntry
+                Dim team_found As Boolean = False
                 Dim tCLI As Class_Server.handleClinet = Nothing
                 For Each DE As DictionaryEntry In core._SERVER.User_List
-                    cDE = DE
-                    tCLI = cDE.Value
+                    tCLI = DE.Value
                     If tCLI.GetClientRole.ToString = "team" Then
                         If tst.Element("root").Element("content").Value.ToString = tCLI.GetTeamNumber.ToString + " - " + tCLI.GetTeamName Then
-                            clx = True
+                            team_found = True
                             Exit For
                         Else
-                            clx = False
+                            team_found = False
                         End If
                     End If
                 Next
                 core.Label4.Text = "1"
 
-                If clx And (core.ListView2.Items.IndexOfKey(tCLI.ID) > -1) Then
+                If team_found And (core.ListView2.Items.IndexOfKey(tCLI.ID) > -1) Then
                     core.deactivate_all_teams()
                     core.team_answering_activity = 0
                     core.ListView2.Items(core.ListView2.Items.IndexOfKey(tCLI.ID)).Group = core.ListView2.Groups(1)
@@ -157,14 +155,14 @@ Public Class scenario
                     core.ListView2.Items(core.ListView2.Items.IndexOfKey(tCLI.ID)).SubItems(6).Text = index
 
 
-                    Dim CAT As String = "<root>
+                    Dim spiritmes As String = "<root>
                                         <role>spirit</role>
                                         <type>say_answering_team</type>
                                         <content>
                                             <team>" + tCLI.GetTeamNumber.ToString + "</team>
                                         </content>
                                     </root>"
-                    core._SERVER.Send_to_all_spirits_queue(CAT)
+                    core._SERVER.Send_to_all_spirits_queue(spiritmes)
                     core.ListView2.Enabled = False
                     core.XML2render("question", 1)
                 End If
@@ -172,32 +170,31 @@ Public Class scenario
 
             End Try
         ElseIf tst.Element("root").Element("type").Value.ToString = "auction_ready" Then
-            Dim cpfx As Boolean = False
+            Dim bid_rejected As Boolean = False
             If (Convert.ToInt32(tst.Element("root").Element("content").Value) > cli.stavka) And (cli.kopilka >= Convert.ToInt32(tst.Element("root").Element("content").Value)) Then
                 cli.stavka = Convert.ToInt32(tst.Element("root").Element("content").Value)
 
                 Dim CLL As Class_Server.handleClinet = Nothing
 
                 For Each DE As DictionaryEntry In core._SERVER.User_List
-                    Dim cDE As DictionaryEntry = DE
-                    CLL = cDE.Value
+                    CLL = DE.Value
                     If (CLL.GetClientRole.ToString = "team") And (Not (CLL.GetTeamNumber = cli.GetTeamNumber)) Then
                         If CLL.stavka >= cli.stavka Then
-                            cpfx = True
+                            bid_rejected = True
                             Exit For
                         End If
                     End If
                 Next
 
             Else
-                cpfx = True
+                bid_rejected = True
             End If
 
-            If Not (cpfx) Then
+            If Not (bid_rejected) Then
                 core.stavka = Convert.ToInt32(tst.Element("root").Element("content").Value)
                 core.stavka_maker = cli.GetTeamNumber
 
-                Dim CL As String = "<root>
+                Dim spiritmes As String = "<root>
                                         <role>spirit</role>
                                         <type>say_make_stavka</type>
                                         <content>
@@ -205,28 +202,26 @@ Public Class scenario
                                             <stavka>" + core.stavka.ToString + "</stavka>
                                         </content>
                                     </root>"
-                core._SERVER.Send_to_all_spirits_queue(CL)
+                core._SERVER.Send_to_all_spirits_queue(spiritmes)
                 Me.send_notify_queue("all", ("Команда #" + cli.GetTeamNumber.ToString + " " + cli.GetTeamName.ToString + " сделала ставку " & core.stavka))
             End If
-
-            cpfx = False
 
         ElseIf tst.Element("root").Element("type").Value.ToString = "bonus_imun" Then
             If (core.team_answering_activity = 0) And (core.isFreeAnswer = False) And (core.question_active_now = True) And (cli.bonus_counter = 1) And (core.ListView2.Groups(1).Items.Count > 0) Then
                 If core.ListView2.Groups(1).Items(0).SubItems(0).Text = cli.GetTeamNumber.ToString Then
                     cli.bonus_counter = 0
                     cli.bonus_imune = True
-                    Dim CAT As String = "<root>
+                    Dim spiritmes As String = "<root>
                                         <role>spirit</role>
                                         <type>say_get_imun</type>
                                         <content>
                                             <team>" + cli.GetTeamNumber.ToString + "</team>
                                         </content>
                                     </root>"
-                    core._SERVER.Send_to_all_spirits_queue(CAT)
+                    core._SERVER.Send_to_all_spirits_queue(spiritmes)
                     core._SERVER.Send_to_user_queue(cli, "<root><role>server</role><type>close_bonus_panel</type></root>")
-                    Dim CNOT As String = "Команда #" + cli.GetTeamNumber.ToString + " " + cli.GetTeamName.ToString + " " + "использовала иммунитет"
-                    Me.send_notify_queue("all", CNOT)
+                    Dim notice As String = "Команда #" + cli.GetTeamNumber.ToString + " " + cli.GetTeamName.ToString + " " + "использовала иммунитет"
+                    Me.send_notify_queue("all", notice)
                 End If
             End If
         ElseIf tst.Element("root").Element("type").Value.ToString = "bonus_double" Then
@@ -235,17 +230,17 @@ Public Class scenario
                     cli.bonus_counter = 0
                     core.DataGridView2.SelectedCells(0).Value = Convert.ToInt32(core.DataGridView2.SelectedCells(0).Value) * 2
                     core.ListView2.Groups(1).Items(0).SubItems(6).Text = core.DataGridView2.SelectedCells(0).Value.ToString
-                    Dim CAT As String = "<root>
+                    Dim spiritmes As String = "<root>
                                         <role>spirit</role>
                                         <type>say_get_bonus_double</type>
                                         <content>
                                             <team>" + cli.GetTeamNumber.ToString + "</team>
                                         </content>
                                     </root>"
-                    core._SERVER.Send_to_all_spirits_queue(CAT)
+                    core._SERVER.Send_to_all_spirits_queue(spiritmes)
                     core._SERVER.Send_to_user_queue(cli, "<root><role>server</role><type>close_bonus_panel</type></root>")
-                    Dim CNOT As String = "Команда #" + cli.GetTeamNumber.ToString + " " + cli.GetTeamName.ToString + " " + "использовала удвоение стоимости вопроса, теперь вопрос стоит " + core.DataGridView2.SelectedCells(0).Value.ToString
-                    Me.send_notify_queue("all", CNOT)
+                    Dim notice As String = "Команда #" + cli.GetTeamNumber.ToString + " " + cli.GetTeamName.ToString + " " + "использовала удвоение стоимости вопроса, теперь вопрос стоит " + core.DataGridView2.SelectedCells(0).Value.ToString
+                    Me.send_notify_queue("all", notice)
                 End If
             End If
         ElseIf tst.Element("root").Element("type").Value.ToString = "game_content" Then
@@ -255,30 +250,25 @@ Public Class scenario
             If (core.team_answering_activity = 0) And (core.isFreeAnswer = False) And (core.Label2.Text.ToString = "normal") And (core.question_active_now = True) And (cli.bonus_counter = 1) And (core.ListView2.Groups(1).Items.Count > 0) Then
                 If core.ListView2.Groups(1).Items(0).SubItems(0).Text = cli.GetTeamNumber.ToString Then
                     cli.bonus_counter = 0
-                    Dim CAT As String = "<root>
+                    Dim spiritmes As String = "<root>
                                         <role>spirit</role>
                                         <type>say_get_bonus_pig</type>
                                         <content>
                                             <team>" + cli.GetTeamNumber.ToString + "</team>
                                         </content>
                                     </root>"
-                    core._SERVER.Send_to_all_spirits_queue(CAT)
+                    core._SERVER.Send_to_all_spirits_queue(spiritmes)
                     core._SERVER.Send_to_user_queue(cli, "<root><role>server</role><type>close_bonus_panel</type></root>")
-                    Dim CNOT As String = "Команда #" + cli.GetTeamNumber.ToString + " " + cli.GetTeamName.ToString + " " + "хочет подложить свинтуса другой команде."
-                    Me.send_notify_queue("all", CNOT)
+                    Dim notice As String = "Команда #" + cli.GetTeamNumber.ToString + " " + cli.GetTeamName.ToString + " " + "хочет подложить свинтуса другой команде."
+                    Me.send_notify_queue("all", notice)
 
                     Try
-                        Dim cpfx As Integer = 0
                         For Each DE As DictionaryEntry In core._SERVER.User_List
-                            Dim cDE As DictionaryEntry = DE
-                            Dim cCLI As Class_Server.handleClinet
-                            cCLI = cDE.Value
+                            Dim cCLI As Class_Server.handleClinet = DE.Value
                             If cCLI.GetTeamNumber.ToString = cli.GetTeamNumber.ToString Then
                                 Dim cl As String = ""
                                 For Each WW As DictionaryEntry In core._SERVER.User_List
-                                    Dim cWW As DictionaryEntry = WW
-                                    Dim ccCLI As Class_Server.handleClinet
-                                    ccCLI = cWW.Value
+                                    Dim ccCLI As Class_Server.handleClinet = WW.Value
                                     If (ccCLI.GetClientRole = "team") And Not (cCLI.GetTeamNumber = ccCLI.GetTeamNumber) Then
                                         cl += "<team>" + System.Security.SecurityElement.Escape(ccCLI.GetTeamNumber.ToString + " - " + ccCLI.GetTeamName) + "</team>"
                                     End If
@@ -310,9 +300,9 @@ Public Class scenario
 
         ElseIf tst.Element("root").Element("type").Value.ToString = "free_answer" Then
             Dim ANSWER As String = tst.Element("root").Element("content").Element("answer").Value.ToString
-            Dim ahcom As Integer = 0
+            Dim answer_cost As Integer = 0
             Try
-                ahcom = Convert.ToInt32(tst.Element("root").Element("content").Element("cost").Value.ToString)
+                answer_cost = Convert.ToInt32(tst.Element("root").Element("content").Element("cost").Value.ToString)
             Catch ex As Exception
 
             End Try
@@ -324,22 +314,22 @@ Public Class scenario
                         core.ListView2.Items(core.ListView2.Items.IndexOfKey(cli.ID)).SubItems(4).Text = "Отвечает"
 
                         Dim index As Integer = 0
-                        If Not ahcom = 0 Then
-                            index = ahcom
+                        If Not answer_cost = 0 Then
+                            index = answer_cost
                         Else
                             index = Convert.ToInt16(core.DataGridView2.SelectedCells(0).Value)
                         End If
                         core.ListView2.Items(core.ListView2.Items.IndexOfKey(cli.ID)).SubItems(5).Text = ANSWER
                         core.ListView2.Items(core.ListView2.Items.IndexOfKey(cli.ID)).SubItems(6).Text = index
 
-                        Dim CAT As String = "<root>
+                        Dim spiritmes As String = "<root>
                                         <role>spirit</role>
                                         <type>say_team</type>
                                         <content>
                                             <team>" + cli.GetTeamNumber.ToString + "</team>
                                         </content>
                                     </root>"
-                        core._SERVER.Send_to_all_spirits_queue(CAT)
+                        core._SERVER.Send_to_all_spirits_queue(spiritmes)
                     End If
                 End If
             End If
