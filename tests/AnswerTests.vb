@@ -1,4 +1,4 @@
-''' <summary>Questions and answers from the host's tool strip and the team windows: jobs 9 to 13.</summary>
+''' <summary>Questions and answers from the host's tool strip and the team windows.</summary>
 Public Class AnswerTests
 
     Private Shared Function Values(ByVal g As Game, ByVal who As Object, ByVal type As String, Optional ByVal count As Integer = 1) As String()

@@ -1,4 +1,4 @@
-''' <summary>The client copies: team terminal, scoreboard and presenter pages, voice station, notices (jobs 24 to 27).</summary>
+''' <summary>The client copies: team terminal, scoreboard and presenter pages, voice station, notices.</summary>
 Public Class ClientTests
 
     <Fact>

@@ -1,4 +1,4 @@
-''' <summary>The signalling device (job 21) with no device on this machine.</summary>
+''' <summary>The signalling device with no device on this machine.</summary>
 Public Class DeviceTests
 
     <Fact>

@@ -1,4 +1,4 @@
-''' <summary>The game from the host's tabs, with team copies and a voice station: jobs 7 to 19.</summary>
+''' <summary>The game from the host's tabs, with team copies and a voice station.</summary>
 Public Class GameTests
 
     Private Shared Function Said(ByVal g As Game, ByVal type As String) As List(Of String)

@@ -1,4 +1,4 @@
-''' <summary>The hub and the links to it: jobs 2, 3, 4, 22, 23 and 27.</summary>
+''' <summary>The hub and the links to it.</summary>
 Public Class HubTests
 
     Private Shared Function Log(ByVal c As AppCopy) As String

@@ -1,4 +1,4 @@
-''' <summary>Games from the main host with a key (job 5), against the stand-in in stubs/MainHost.</summary>
+''' <summary>Games from the main host with a key, against the stand-in in stubs/MainHost.</summary>
 Public Class MainHostTests
 
     <Fact>

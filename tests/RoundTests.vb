@@ -1,4 +1,4 @@
-''' <summary>The round's special parts from the host's tool strips and the team windows: jobs 14 to 19.</summary>
+''' <summary>The round's special parts from the host's tool strips and the team windows.</summary>
 Public Class RoundTests
 
     ' The team window of the copy whose UI thread runs this.

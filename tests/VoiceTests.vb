@@ -1,4 +1,4 @@
-''' <summary>The voice: say_digit's clips, the voice settings and the voice station (jobs 20, 26).</summary>
+''' <summary>The voice: say_digit's clips, the voice settings and the voice station.</summary>
 Public Class VoiceTests
 
     ''' <summary>The names of the clips a voice plays while act runs, in order.</summary>
